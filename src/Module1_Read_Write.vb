@@ -1,0 +1,246 @@
+Module Module1_Read_Write
+    Public MIMACLEAR As Boolean = False
+    ''' <summary>
+    ''' Pads to two hex digits so four bytes always join to eight characters: 10 gives "0A", 200
+    ''' gives "C8".
+    ''' </summary>
+    Public Function NUMtoHEX(ByVal num As Integer) As String
+        Dim ans1 As String
+        If num < 16 Then
+            ans1 = Replace("0" & Hex(num), " ", "")
+        Else
+            ans1 = Replace(Hex(num), " ", "")
+        End If
+        NUMtoHEX = ans1
+    End Function
+    ''' <summary>
+    ''' Fills the channel grid from ReadData row 5 onward, one row per grid row, then the general
+    ''' options from row 21.
+    ''' </summary>
+    Public Sub ReadToLoad()
+        Dim loadv As Integer, tv1 As String, tv2 As String, tv3 As String, tv4 As String, twobit As Byte
+        For loadv = 0 To Form1.DGV.Rows.Count - 1
+            ' Bytes 7 down to 4 give the receive frequency, most significant first. Bytes 11 to 8
+            ' give the transmit frequency.
+            tv1 = NUMtoHEX(ReadData(loadv + 5, 7)) & NUMtoHEX(ReadData(loadv + 5, 6)) & NUMtoHEX(ReadData(loadv + 5, 5)) & NUMtoHEX(ReadData(loadv + 5, 4))
+            tv2 = NUMtoHEX(ReadData(loadv + 5, 11)) & NUMtoHEX(ReadData(loadv + 5, 10)) & NUMtoHEX(ReadData(loadv + 5, 9)) & NUMtoHEX(ReadData(loadv + 5, 8))
+            ' Bit 1 of byte 16 decides whether tone bytes 12 to 15 are shown.
+            twobit = (ReadData(loadv + 5, 16) And 2) \ 2
+            ' With AgreementFlag the hex digits are read as decimal: bytes 00 50 62 40 give
+            ' "40625000", shown as 406.25.
+            If AgreementFlag = True Then
+
+                ' Any "FF" pair marks the channel unused and skips the rest of its row.
+                If InStr(1, tv1, "FF") <> 0 Then
+                    Form1.DGV.Item(2, loadv).Value = Nothing
+                    Continue For
+                Else
+                    Dim aaa1 As Single = Val(tv1) / 100000
+                    Dim co1 As Integer
+                    ' aaa1 is not recomputed, so the exit test only changes if selecting an index
+                    ' changes RXFQMin or RXFQMax. If none fits, index Com1Max - 1 stays selected.
+                    If Not (aaa1 >= RXFQMin And aaa1 <= RXFQMax) Then
+                        For co1 = 0 To Com1Max - 1
+                            Form1.CB1index = co1
+                            Form1.ComboBox1.SelectedIndex = co1
+                            If aaa1 >= RXFQMin And aaa1 <= RXFQMax Then Exit For
+                        Next
+                    End If
+                    Form1.DGV.Item(1, loadv).Value = Format(Val(tv1) / 100000, "000.00000")
+                    If tv2 = "FFFFFFFF" Then
+                        Form1.DGV.Item(3, loadv).Value = Nothing
+                    Else
+                        Form1.DGV.Item(3, loadv).Value = Format(Val(tv2) / 100000, "000.00000")
+                    End If
+                End If
+            Else
+                ' All-FF bytes mean no receive frequency.
+                If tv1 = "FFFFFFFF" Then
+                    Form1.DGV.Item(1, loadv).Value = Nothing
+                Else
+                    ' Binary form: "00989680" is 10000000, shown as "100.00000".
+                    Dim aaa2 As Single = CDbl("&H" & tv1) / 100000
+                    Dim co2 As Integer
+                    If Not (aaa2 >= RXFQMin And aaa2 <= RXFQMax) Then
+                        For co2 = 0 To Com1Max - 1
+                            Form1.CB1index = co2
+                            Form1.ComboBox1.SelectedIndex = co2
+                            If aaa2 >= RXFQMin And aaa2 <= RXFQMax Then Exit For
+                        Next
+                    End If
+                    Form1.DGV.Item(1, loadv).Value = Format(CDbl("&H" & tv1) / 100000, "000.00000")
+                End If
+
+                If tv2 = "FFFFFFFF" Then
+                    Form1.DGV.Item(3, loadv).Value = Nothing
+                Else
+                    Form1.DGV.Item(3, loadv).Value = Format(CDbl("&H" & tv2) / 100000, "000.00000")
+                End If
+            End If
+            ' Only rows with a receive frequency get tones, flags and locked cells.
+            If Form1.DGV.Item(1, loadv).Value <> Nothing Then
+                If twobit <> 0 Then
+                    tv3 = NUMtoHEX(ReadData(loadv + 5, 13)) & NUMtoHEX(ReadData(loadv + 5, 12))
+                    tv4 = NUMtoHEX(ReadData(loadv + 5, 15)) & NUMtoHEX(ReadData(loadv + 5, 14))
+                    ' FFFF means off. A leading 0 or other digit is a tone in tenths, so "0885"
+                    ' gives "88.5". A leading 8 or C marks a code whose low three hex digits go
+                    ' through TenToEight, ending in N or I.
+                    If tv3 = "FFFF" Then
+                        Form1.DGV.Item(2, loadv).Value = "OFF"
+                    Else
+                        If Left(tv3, 1) = "0" Then
+                            tv3 = Format(Val(tv3) / 10, "0.0")
+                        ElseIf Left(tv3, 1) = "8" Then
+                            tv3 = Replace("D" & TenToEight(Val("&H" & Mid(tv3, 2, 3))) & "N", " ", "")
+                        ElseIf Left(tv3, 1) = "C" Then
+                            tv3 = Replace("D" & TenToEight(Val("&H" & Mid(tv3, 2, 3))) & "I", " ", "")
+                        Else
+                            tv3 = Format(Val(tv3) / 10, "0.0")
+                        End If
+                        Form1.DGV.Item(2, loadv).Value = tv3
+                    End If
+                    If tv4 = "FFFF" Then
+                        Form1.DGV.Item(4, loadv).Value = "OFF"
+                    Else
+                        If Left(tv4, 1) = "0" Then
+                            tv4 = Format(Val(tv4) / 10, "0.0")
+                        ElseIf Left(tv4, 1) = "8" Then
+                            tv4 = Replace("D" & TenToEight(Val("&H" & Mid(tv4, 2, 3))) & "N", " ", "")
+                        ElseIf Left(tv4, 1) = "C" Then
+                            tv4 = Replace("D" & TenToEight(Val("&H" & Mid(tv4, 2, 3))) & "I", " ", "")
+                        Else
+                            tv4 = Format(Val(tv4) / 10, "0.0")
+                        End If
+                        Form1.DGV.Item(4, loadv).Value = tv4
+                    End If
+                Else
+                    ' Without bit 1, both tone cells show LangStr(1423).
+                    Form1.DGV.Item(2, loadv).Value = LangStr(1423)
+                    Form1.DGV.Item(4, loadv).Value = LangStr(1423)
+                End If
+                ' Bits 4, 3, 2 and 0 of byte 16 each pick item 0 or 1 of a flag column. Bits 5 to
+                ' 7 follow below.
+                Form1.DGV.Item(5, loadv).Value = Form1.Column6.Items.Item((ReadData(loadv + 5, 16) And &H10) \ &H10)
+                Form1.DGV.Item(6, loadv).Value = Form1.Column7.Items.Item((ReadData(loadv + 5, 16) And &H8) \ &H8)
+                Form1.DGV.Item(7, loadv).Value = Form1.Column8.Items.Item((ReadData(loadv + 5, 16) And &H4) \ &H4)
+                Form1.DGV.Item(8, loadv).Value = Form1.Column9.Items.Item((ReadData(loadv + 5, 16) And &H1) \ &H1)
+
+                Form1.DGV.Item(9, loadv).Value = Form1.Column10.Items.Item((ReadData(loadv + 5, 16) And &H20) \ &H20)
+                Form1.DGV.Item(10, loadv).Value = Form1.Column11.Items.Item((ReadData(loadv + 5, 16) And &H40) \ &H40)
+                Form1.DGV.Item(11, loadv).Value = Form1.Column12.Items.Item((ReadData(loadv + 5, 16) And &H80) \ &H80)
+
+                ' The receive frequency and columns 6 and 7 are locked and greyed on loaded rows.
+                Form1.DGV.Item(1, loadv).ReadOnly = True
+                Form1.DGV.Rows(loadv).Cells(1).Style.BackColor = Color.Gray
+                Form1.DGV.Item(6, loadv).ReadOnly = True
+                Form1.DGV.Rows(loadv).Cells(6).Style.BackColor = Color.Gray
+                Form1.DGV.Item(7, loadv).ReadOnly = True
+                Form1.DGV.Rows(loadv).Cells(7).Style.BackColor = Color.Gray
+            End If
+        Next loadv
+        With Form1
+            ' Byte 4 of row 21 packs bits 1, 0, 2-3, 6 and 4. A nonzero mask converts to True.
+            .CheckBox1.Checked = ReadData(21, 4) And &H2
+            .CheckBox2.Checked = ReadData(21, 4) And &H1
+            Try
+                ' Only value 2 in bits 2-3 selects the second item. Values 0, 1 and 3 select the
+                ' first.
+                Select Case (ReadData(21, 4) And &HC) \ 4
+                    Case 0
+                        .ComboBox8.SelectedIndex = 0
+                    Case 2
+                        .ComboBox8.SelectedIndex = 1
+                    Case Else
+                        .ComboBox8.SelectedIndex = 0
+                End Select
+            Catch
+                .ComboBox8.SelectedIndex = 0
+                ' Clearing bits 2-3 keeps the stored byte in step with the fallback index 0.
+                ReadData(21, 4) = ReadData(21, 4) And &HF3
+            End Try
+            Try
+                .ComboBox7.SelectedIndex = (ReadData(21, 4) And &H40) \ &H40
+            Catch
+                .ComboBox7.SelectedIndex = 0
+            End Try
+            Try
+                ' A byte at or beyond the item count makes SelectedIndex throw, and index 0 is
+                ' used instead.
+                .ComboBox2.SelectedIndex = ReadData(21, 5)
+            Catch
+                .ComboBox2.SelectedIndex = 0
+            End Try
+            Try
+                .ComboBox3.SelectedIndex = ReadData(21, 6)
+            Catch
+                .ComboBox3.SelectedIndex = 0
+            End Try
+            Try
+                .ComboBox4.SelectedIndex = ReadData(21, 7)
+            Catch
+                .ComboBox4.SelectedIndex = 0
+            End Try
+            Try
+                .ComboBox5.SelectedIndex = ReadData(21, 8)
+            Catch
+                .ComboBox5.SelectedIndex = 0
+            End Try
+            Try
+                .ComboBox9.SelectedIndex = ReadData(21, 13)
+            Catch ex As Exception
+                .ComboBox9.SelectedIndex = 0
+            End Try
+
+            Try
+                .ComboBox10.SelectedIndex = ReadData(21, 14)
+            Catch ex As Exception
+                .ComboBox10.SelectedIndex = 0
+            End Try
+            Try
+                .ComboBox6.SelectedIndex = ReadData(21, 11)
+            Catch ex As Exception
+                .ComboBox6.SelectedIndex = 0
+            End Try
+            Try
+                .ComboBox11.SelectedIndex = (ReadData(21, 4) And 16) \ 16
+            Catch
+                .ComboBox11.SelectedIndex = 0
+            End Try
+        End With
+    End Sub
+    ''' <summary>
+    ''' Writes the password into row 22, bytes 4 to 16, one MCodeWRITE byte per character, with 255
+    ''' in unused places.
+    ''' </summary>
+    Public Sub WRITEMIMA()
+        Dim i As Integer
+        ' With TextBox2 empty, TextBox1 is written.
+        If Form1.TextBox2.Text = "" Then
+            For i = 1 To Len(Form1.TextBox1.Text)
+                ReadData(22, 3 + i) = MCodeWRITE(Mid(Form1.TextBox1.Text, i, 1))
+            Next i
+            For i = Len(Form1.TextBox1.Text) + 1 To 13
+                ReadData(22, 3 + i) = 255
+            Next i
+        Else
+            ' Matching texts clear only bytes 4 to 11 and set MIMACLEAR. Otherwise TextBox2 is
+            ' written.
+            If Form1.TextBox1.Text = Form1.TextBox2.Text Then
+                For i = 1 To 8
+                    ReadData(22, 3 + i) = 255
+                Next i
+                MIMACLEAR = True
+            Else
+                MIMACLEAR = False
+
+                For i = 1 To Len(Form1.TextBox2.Text)
+                    ReadData(22, 3 + i) = MCodeWRITE(Mid(Form1.TextBox2.Text, i, 1))
+                Next i
+                For i = Len(Form1.TextBox2.Text) + 1 To 13
+                    ReadData(22, 3 + i) = 255
+                Next i
+            End If
+        End If
+    End Sub
+
+End Module
