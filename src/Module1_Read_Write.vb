@@ -1,6 +1,27 @@
 Module Module1_Read_Write
     Public MIMACLEAR As Boolean = False
     ''' <summary>
+    ''' The radio's memory image: row 5 + n is channel n, row 21 the general options, row 22 the
+    ''' password.
+    ''' </summary>
+    Public ReadData(22, 16) As Byte
+    ''' <summary>
+    ''' False reads frequencies as binary, True as BCD digits.
+    ''' </summary>
+    Public AgreementFlag As Boolean
+    ''' <summary>
+    ''' A DCS code value to its three octal digits: 19 gives "023".
+    ''' </summary>
+    Public Function TenToEight(ByVal num As Integer) As String
+        TenToEight = Right("000" & Oct(num), 3)
+    End Function
+    ''' <summary>
+    ''' One password character to its byte, its character code.
+    ''' </summary>
+    Public Function MCodeWRITE(ByVal code As String) As Byte
+        MCodeWRITE = Asc(code)
+    End Function
+    ''' <summary>
     ''' Pads to two hex digits so four bytes always join to eight characters: 10 gives "0A", 200
     ''' gives "C8".
     ''' </summary>

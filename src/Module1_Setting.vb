@@ -20,6 +20,39 @@ Module Module1_Setting
     Public CB1Flag As Boolean = False  '信道数改变
     Public LangFlag As Boolean      '语言判断
     Public INILen As Integer
+    Public CTCIndex(260) As String
+
+    ''' <summary>
+    ''' "OFF", the 50 CTCSS tones, then the 105 DCS codes ending in N and again ending in I.
+    ''' </summary>
+    Sub CTCIndexLoad()
+        Dim Tone() As String = Split("67.0 69.3 71.9 74.4 77.0 79.7 82.5 85.4 88.5 91.5 94.8 97.4 100.0 103.5 107.2 110.9 114.8 118.8 123.0 127.3 131.8 136.5 141.3 146.2 151.4 156.7 159.8 162.2 165.5 167.9 171.3 173.8 177.3 179.9 183.5 186.2 189.9 192.8 196.6 199.5 203.5 206.5 210.7 218.1 225.7 229.1 233.6 241.8 250.3 254.1")
+        Dim Code() As String = Split("023 025 026 031 032 036 043 047 051 053 054 065 071 072 073 074 114 115 116 122 125 131 132 134 143 145 152 155 156 162 165 172 174 205 212 223 225 226 243 244 245 246 251 252 255 261 263 265 266 271 274 306 311 315 325 331 332 343 346 351 356 364 365 371 411 412 413 423 431 432 445 446 452 454 455 462 464 465 466 503 506 516 523 526 532 546 565 606 612 624 627 631 632 645 654 662 664 703 712 723 731 732 734 743 754")
+        CTCIndex(0) = "OFF"
+        For i = 0 To 49
+            CTCIndex(i + 1) = Tone(i)
+        Next
+        For i = 0 To 104
+            CTCIndex(i + 51) = "D" & Code(i) & "N"
+            CTCIndex(i + 156) = "D" & Code(i) & "I"
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A blank image, every byte 255, and CHMAX fresh grid rows numbered from 1.
+    ''' </summary>
+    Sub FormDataLoad()
+        For R = 0 To 22
+            For N = 0 To 16
+                ReadData(R, N) = 255
+            Next
+        Next
+        Form1.DGV.Rows.Clear()
+        Form1.DGV.Rows.Add(CHMAX)
+        For R = 0 To CHMAX - 1
+            Form1.DGV.Item(0, R).Value = R + 1
+        Next
+    End Sub
 
     Sub LOADPATHL()
         Dim Z, I As Integer

@@ -1,0 +1,20 @@
+Public Class Form1
+    ''' <summary>
+    ''' The band selected in ComboBox1, whose limits are RXFQMin and RXFQMax.
+    ''' </summary>
+    Public CB1index As Integer
+
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Language_set1()
+        LOADPATHL()
+        Form1_Asetup()
+        NewLoad()
+        SelectIni()
+    End Sub
+
+    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
+        CB1index = ComboBox1.SelectedIndex
+        RXFQMin = SetRXFQMin(CB1index)
+        RXFQMax = SetRXFQMax(CB1index)
+    End Sub
+End Class
