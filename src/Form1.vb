@@ -17,4 +17,19 @@ Public Class Form1
         RXFQMin = SetRXFQMin(CB1index)
         RXFQMax = SetRXFQMax(CB1index)
     End Sub
+
+    Private Sub NewToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NewToolStripMenuItem.Click, NewToolStripButton.Click
+        NewLoad()
+        NewLoad1()
+    End Sub
+
+    Private Sub OpenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpenToolStripMenuItem.Click, OpenToolStripButton.Click
+        Dim Dialog As New OpenFileDialog With {.Filter = "*.dat|*.dat", .InitialDirectory = PathLoad}
+        If Dialog.ShowDialog() = DialogResult.OK Then OpenFileLoad(Dialog.FileName)
+    End Sub
+
+    Private Sub SaveToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveToolStripMenuItem.Click, SaveToolStripButton.Click
+        Dim Dialog As New SaveFileDialog With {.Filter = "*.dat|*.dat", .InitialDirectory = PathLoad}
+        If Dialog.ShowDialog() = DialogResult.OK Then SaveFileData(Dialog.FileName)
+    End Sub
 End Class

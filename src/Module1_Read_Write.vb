@@ -230,6 +230,73 @@ Module Module1_Read_Write
         End With
     End Sub
     ''' <summary>
+    ''' The mirror of ReadToLoad: the grid rows and the general options back into ReadData.
+    ''' </summary>
+    Public Sub LoadToRead()
+        Dim loadv As Integer, N As Integer, flags As Integer
+        Dim Masks() As Integer = {&H10, &H8, &H4, &H1, &H20, &H40, &H80}
+        For loadv = 0 To Form1.DGV.Rows.Count - 1
+            ' A row without a receive frequency is an unused channel.
+            If CStr(Form1.DGV.Item(1, loadv).Value) = "" Then
+                For N = 4 To 16
+                    ReadData(loadv + 5, N) = 255
+                Next
+                Continue For
+            End If
+            FreqToData(loadv + 5, 4, Form1.DGV.Item(1, loadv).Value)
+            FreqToData(loadv + 5, 8, Form1.DGV.Item(3, loadv).Value)
+            ToneToData(loadv + 5, 12, Form1.DGV.Item(2, loadv).Value)
+            ToneToData(loadv + 5, 14, Form1.DGV.Item(4, loadv).Value)
+            ' Bit 1 shows the tones; the flag columns take the bits that ReadToLoad reads, and an
+            ' empty cell counts as item 0.
+            flags = 2
+            For N = 0 To 6
+                flags = flags Or Math.Max(0, CType(Form1.DGV.Columns(N + 5), DataGridViewComboBoxColumn).Items.IndexOf(Form1.DGV.Item(N + 5, loadv).Value)) * Masks(N)
+            Next
+            ReadData(loadv + 5, 16) = flags
+        Next loadv
+        With Form1
+            ' Bits 5 and 7 of byte 4 are kept; ComboBox8's index 1 is the value 2 in bits 2-3.
+            ReadData(21, 4) = (ReadData(21, 4) And &HA0) Or If(.CheckBox1.Checked, 2, 0) Or If(.CheckBox2.Checked, 1, 0) Or
+                .ComboBox8.SelectedIndex * 8 Or .ComboBox7.SelectedIndex * &H40 Or .ComboBox11.SelectedIndex * &H10
+            Dim Boxes() As ComboBox = {.ComboBox2, .ComboBox3, .ComboBox4, .ComboBox5, .ComboBox6, .ComboBox9, .ComboBox10}
+            Dim Places() As Integer = {5, 6, 7, 8, 11, 13, 14}
+            For N = 0 To 6
+                ReadData(21, Places(N)) = Boxes(N).SelectedIndex
+            Next
+        End With
+    End Sub
+    ''' <summary>
+    ''' A frequency times 100000 as eight digits, hex (binary form) or decimal (AgreementFlag), into
+    ''' bytes First to First + 3, the most significant last. An empty value gives four 255.
+    ''' </summary>
+    Private Sub FreqToData(ByVal Row As Integer, ByVal First As Integer, ByVal Value As Object)
+        Dim Digits As String = "FFFFFFFF"
+        If CStr(Value) <> "" Then
+            Dim Number As Long = Math.Round(Val(Value) * 100000)
+            If AgreementFlag = True Then Digits = Format(Number, "00000000") Else Digits = Right("0000000" & Hex(Number), 8)
+        End If
+        For i = 0 To 3
+            ReadData(Row, First + i) = CByte("&H" & Mid(Digits, 7 - 2 * i, 2))
+        Next
+    End Sub
+    ''' <summary>
+    ''' A tone cell into bytes First and First + 1, high byte last: "OFF" gives FFFF, "D023N"
+    ''' &amp;H8013, "D023I" &amp;HC013 and "88.5" &amp;H0885.
+    ''' </summary>
+    Private Sub ToneToData(ByVal Row As Integer, ByVal First As Integer, ByVal Value As Object)
+        Dim Tone As String = CStr(Value), Code As Integer
+        If Tone = "" Or Tone = "OFF" Then
+            Code = &HFFFF
+        ElseIf Left(Tone, 1) = "D" Then
+            Code = Val("&O" & Mid(Tone, 2, 3)) + If(Right(Tone, 1) = "I", &HC000, &H8000)
+        Else
+            Code = Val("&H" & Format(Val(Tone) * 10, "0000"))
+        End If
+        ReadData(Row, First + 1) = Code \ 256
+        ReadData(Row, First) = Code And 255
+    End Sub
+    ''' <summary>
     ''' Writes the password into row 22, bytes 4 to 16, one MCodeWRITE byte per character, with 255
     ''' in unused places.
     ''' </summary>
