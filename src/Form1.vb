@@ -9,7 +9,19 @@ Public Class Form1
         LOADPATHL()
         Form1_Asetup()
         NewLoad()
-        SelectIni()
+        TrySelectIni()
+    End Sub
+
+    ''' <summary>
+    ''' SelectIni, with a language file that can't be read shown in a message box; the words
+    ''' stay as they were.
+    ''' </summary>
+    Public Sub TrySelectIni()
+        Try
+            SelectIni()
+        Catch ex As Exception
+            ShowCenteredMessageBox(ex.Message, MsgBoxStyle.Critical)
+        End Try
     End Sub
 
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
@@ -31,5 +43,25 @@ Public Class Form1
     Private Sub SaveToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveToolStripMenuItem.Click, SaveToolStripButton.Click
         Dim Dialog As New SaveFileDialog With {.Filter = "*.dat|*.dat", .InitialDirectory = PathLoad}
         If Dialog.ShowDialog() = DialogResult.OK Then SaveFileData(Dialog.FileName)
+    End Sub
+
+    Private Sub LanguageMenu_Click(sender As Object, e As EventArgs) Handles LanguageMenu.Click, ToolStripButton1.Click
+        Form4.ComboBox1.SelectedIndex = If(LangFlag, 1, 0)
+        Form4.ShowDialog()
+    End Sub
+
+    Private Sub ComportMenu_Click(sender As Object, e As EventArgs) Handles ComportMenu.Click, ToolStripButton2.Click
+        Form3.ComboBox1.Items.Clear()
+        Form3.ComboBox1.Items.AddRange(IO.Ports.SerialPort.GetPortNames())
+        Form3.ComboBox1.Text = SaveCompotr
+        Form3.ShowDialog()
+    End Sub
+
+    Private Sub AboutMenu_Click(sender As Object, e As EventArgs) Handles AboutMenu.Click
+        Form5.ShowDialog()
+    End Sub
+
+    Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
+        Close()
     End Sub
 End Class

@@ -14,7 +14,15 @@ Public Class Form4
         ComboBox1.Items.AddRange({"English", "中文"})
         Button1.SetBounds(40, 70, 90, 28)
         Button2.SetBounds(150, 70, 90, 28)
+        Button2.DialogResult = DialogResult.Cancel
         ClientSize = New Size(280, 110)
         Controls.AddRange({Label1, ComboBox1, Button1, Button2})
+    End Sub
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        LangFlag = ComboBox1.SelectedIndex = 1
+        Language_set2()
+        Form1.TrySelectIni()
+        Close()
     End Sub
 End Class
