@@ -53,7 +53,7 @@ Module Module1_Read_Write
 
                 ' Any "FF" pair marks the channel unused and skips the rest of its row.
                 If InStr(1, tv1, "FF") <> 0 Then
-                    Form1.DGV.Item(2, loadv).Value = Nothing
+                    Form1.DGV.Item(1, loadv).Value = Nothing
                     Continue For
                 Else
                     Dim aaa1 As Single = Val(tv1) / 100000

@@ -74,9 +74,9 @@ Module Module1_Setting
         End Try
         For I = 0 To PathLong
             If Mid(Replace(SetL0ng(I), " ", ""), 1, 4).ToLower = "path" Then
-                ' "path" plus one separator character is 5 characters, so the value starts at
-                ' character 6. For example "Path = D:\a" gives "D:\a".
-                Module1_ZFile.PathLoad = Mid(Replace(SetL0ng(I), " ", ""), 6, Len(Replace(SetL0ng(I), " ", "")) - 5)
+                ' "path" and one separator character come before the value, whose inner spaces are
+                ' kept. For example "Path = D:\a b" gives "D:\a b".
+                Module1_ZFile.PathLoad = Trim(Mid(LTrim(Mid(LTrim(SetL0ng(I)), 5)), 2))
                 Exit For
             End If
         Next
@@ -298,6 +298,8 @@ Module Module1_Setting
             .ComboBox8.Items.Clear()
             .ComboBox8.Items.Add(LangStr(1401))
             .ComboBox8.Items.Add(LangStr(1403))
+            ' As in ReadToLoad, only the value 2 in bits 2-3 selects item 1.
+            .ComboBox8.SelectedIndex = If((ReadData(21, 4) And &HC) = 8, 1, 0)
 
             .ComboBox7.Items.Clear()
             .ComboBox7.Items.Add(LangStr(1404))

@@ -30,7 +30,7 @@ Public Class SettingTests
         Try
             File.WriteAllLines(Log, {"Last = x", "Path = /tmp/radio files"})
             LOADPATHL()
-            Assert.Equal("/tmp/radiofiles", PathLoad)
+            Assert.Equal("/tmp/radio files", PathLoad)
         Finally
             File.Delete(Log)
         End Try

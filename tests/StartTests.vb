@@ -62,15 +62,19 @@ Public Class StartTests
         AgreementFlag = True
         Try
             ReadToLoad()
+            Assert.Equal("406.25000", F.DGV.Item(1, 0).Value)
+            Assert.Null(F.DGV.Item(3, 0).Value)
+            Assert.Equal(1, F.CB1index)
+            Assert.Equal(1, F.ComboBox1.SelectedIndex)
+            Assert.Equal(400, RXFQMin)
+            Assert.Equal(480, RXFQMax)
+            ' Loaded again with an FF pair, channel 1 is unused and loses its frequency.
+            ReadData(5, 7) = &HFF
+            ReadToLoad()
+            Assert.Null(F.DGV.Item(1, 0).Value)
         Finally
             AgreementFlag = False
         End Try
-        Assert.Equal("406.25000", F.DGV.Item(1, 0).Value)
-        Assert.Null(F.DGV.Item(3, 0).Value)
-        Assert.Equal(1, F.CB1index)
-        Assert.Equal(1, F.ComboBox1.SelectedIndex)
-        Assert.Equal(400, RXFQMin)
-        Assert.Equal(480, RXFQMax)
     End Sub
 
     Private Shared Function RowText(F As Form1, R As Integer) As String()
