@@ -53,7 +53,7 @@ Public Class Form1
     Private Sub ComportMenu_Click(sender As Object, e As EventArgs) Handles ComportMenu.Click, ToolStripButton2.Click
         Form3.ComboBox1.Items.Clear()
         Form3.ComboBox1.Items.AddRange(IO.Ports.SerialPort.GetPortNames())
-        Form3.ComboBox1.Text = SaveCompotr
+        Form3.ComboBox1.Text = SaveComport
         Form3.ShowDialog()
     End Sub
 

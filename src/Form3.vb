@@ -19,7 +19,7 @@ Public Class Form3
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        SaveCompotr = ComboBox1.Text
+        SaveComport = ComboBox1.Text
         Language_set2()
         Close()
     End Sub

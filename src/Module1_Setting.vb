@@ -15,7 +15,7 @@ Module Module1_Setting
     Public AllKey As String
     Public HANDSRT As String
     Public DatFirstName As String '收音机型号
-    Public SaveCompotr As String
+    Public SaveComport As String
     Public PathLong As Short
     Public CB1Flag As Boolean = False  '信道数改变
     Public LangFlag As Boolean      '语言判断
@@ -111,7 +111,7 @@ Module Module1_Setting
             ' "masterkey=" is 10 characters, so the key is the 6 characters that follow it.
             If Mid(Replace(SetLang(R), " ", ""), 1, 9).ToLower = "masterkey" Then AllKey = Mid(Replace(SetLang(R), " ", ""), 11, 6)
             If Mid(Replace(SetLang(R), " ", ""), 1, 9).ToLower = "radioname" Then DatFirstName = Mid(Replace(SetLang(R), " ", ""), 11, Len(Replace(SetLang(R), " ", "")) - 10)
-            If Mid(Replace(SetLang(R), " ", ""), 1, 7).ToLower = "comport" Then SaveCompotr = Mid(Replace(SetLang(R), " ", ""), 9, Len(Replace(SetLang(R), " ", "")) - 8)
+            If Mid(Replace(SetLang(R), " ", ""), 1, 7).ToLower = "comport" Then SaveComport = Mid(Replace(SetLang(R), " ", ""), 9, Len(Replace(SetLang(R), " ", "")) - 8)
         Next
         Dim fttttt, onssss As String
         Dim a As Integer
@@ -157,7 +157,7 @@ Module Module1_Setting
         Else
             SetLang(0) = "Language = English"
         End If
-        SetLang(1) = "Comport = " + SaveCompotr
+        SetLang(1) = "Comport = " + SaveComport
         ' FileLong counts the Nothing that ended the read, so indexes 0 to FileLong - 2 are
         ' exactly the lines read. The writer has already emptied the file, so Language_set1 must
         ' run first. If it read nothing, FileLong is 0 and the file is left empty.

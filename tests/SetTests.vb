@@ -35,9 +35,9 @@ Public Class SetTests
             Dialog.ComboBox1.Text = "/dev/ttyUSB3"
             Dialog.Button1.PerformClick()
             Assert.Equal("Comport = /dev/ttyUSB3", File.ReadAllLines(Ini)(1))
-            SaveCompotr = ""
+            SaveComport = ""
             Language_set1()
-            Assert.Equal("/dev/ttyUSB3", SaveCompotr)
+            Assert.Equal("/dev/ttyUSB3", SaveComport)
         Finally
             File.WriteAllBytes(Ini, Kept)
             Language_set1()

@@ -9,7 +9,7 @@ Public Class SettingTests
                 "FQValue3 = 66-88MHz", "DataMin3 = 66", "DataMax3 = 88", "[Channel]", "Channel = 12"})
             Language_set1()
             Assert.True(LangFlag)
-            Assert.Equal("COM7", SaveCompotr)
+            Assert.Equal("COM7", SaveComport)
             Assert.Equal("Test9", DatFirstName)
             Assert.Equal("66-88MHz", FREQSELECT(3))
             Assert.Equal(350, SetRXFQMin(0))
