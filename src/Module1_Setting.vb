@@ -13,7 +13,7 @@ Module Module1_Setting
     Public FileLong As Integer
     Public ReadOrWrite As String
     Public AllKey As String
-    Public HANDSRT As String
+    Public HANDSTR As String
     Public DatFirstName As String '收音机型号
     Public SaveComport As String
     Public PathLong As Short
@@ -144,7 +144,7 @@ Module Module1_Setting
             If Mid(Replace(SetLang(R), " ", ""), 1, 7).ToUpper = "CHANNEL" Then CHMAX = Val(Mid(Replace(SetLang(R), " ", ""), 9, Len(Replace(SetLang(R), " ", "")) - 8))
             Dim bb As String = Mid(Replace(SetLang(R), " ", ""), 1, 13).ToLower
             ' "communication=" is 14 characters; up to 21 characters after it are kept.
-            If Mid(Replace(SetLang(R), " ", ""), 1, 13).ToLower = "communication" Then HANDSRT = Mid(Replace(SetLang(R), " ", ""), 15, 21)
+            If Mid(Replace(SetLang(R), " ", ""), 1, 13).ToLower = "communication" Then HANDSTR = Mid(Replace(SetLang(R), " ", ""), 15, 21)
         Next
     End Sub
 
