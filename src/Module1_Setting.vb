@@ -3,7 +3,7 @@ Module Module1_Setting
     Public SetRXFQMax(100) As Integer
     Public SetRXFQMin(100) As Integer
     Dim SetLang(1000) As String
-    Dim SetL0ng(100) As String          '文件路径
+    Dim PathLines(100) As String        '文件路径
     Public LangStr(2000) As String
     Public ChannelCount As Integer
     Public RXFQMax As Integer
@@ -62,9 +62,9 @@ Module Module1_Setting
             mystreamreader = New IO.StreamReader(Path)
             Z = 0
             Do
-                SetL0ng(Z) = mystreamreader.ReadLine
+                PathLines(Z) = mystreamreader.ReadLine
                 Z = Z + 1
-            Loop Until SetL0ng(Z - 1) Is Nothing
+            Loop Until PathLines(Z - 1) Is Nothing
             mystreamreader.Close()
             ' Z also counts the Nothing that ends the read. If the file cannot be opened, Z is
             ' still 0.
@@ -73,10 +73,10 @@ Module Module1_Setting
             PathLong = Z
         End Try
         For I = 0 To PathLong
-            If Mid(Replace(SetL0ng(I), " ", ""), 1, 4).ToLower = "path" Then
+            If Mid(Replace(PathLines(I), " ", ""), 1, 4).ToLower = "path" Then
                 ' "path" and one separator character come before the value, whose inner spaces are
                 ' kept. For example "Path = D:\a b" gives "D:\a b".
-                Module1_ZFile.PathLoad = Trim(Mid(LTrim(Mid(LTrim(SetL0ng(I)), 5)), 2))
+                Module1_ZFile.PathLoad = Trim(Mid(LTrim(Mid(LTrim(PathLines(I)), 5)), 2))
                 Exit For
             End If
         Next
