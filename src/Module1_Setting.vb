@@ -113,26 +113,26 @@ Module Module1_Setting
             If Mid(Replace(SetLang(R), " ", ""), 1, 9).ToLower = "radioname" Then DatFirstName = Mid(Replace(SetLang(R), " ", ""), 11, Len(Replace(SetLang(R), " ", "")) - 10)
             If Mid(Replace(SetLang(R), " ", ""), 1, 7).ToLower = "comport" Then SaveComport = Mid(Replace(SetLang(R), " ", ""), 9, Len(Replace(SetLang(R), " ", "")) - 8)
         Next
-        Dim fttttt, onssss As String
+        Dim bandLine, keyName As String
         Dim a As Integer
         Dim s As Integer = 0
         For R = M To N
-            fttttt = Replace(SetLang(R), " ", "")
-            a = InStr(1, fttttt, "=", CompareMethod.Binary)
+            bandLine = Replace(SetLang(R), " ", "")
+            a = InStr(1, bandLine, "=", CompareMethod.Binary)
             If a Then
                 ' Each key ends in a single index digit just before "=". For example "FQValue2 =
                 ' 400-480" becomes "fqvalue2=400-480", with a = 9, name "fqvalue", index 2 and
                 ' value "400-480". Only indexes 0 to 9 can be reached.
-                onssss = Mid(fttttt, 1, a - 2).ToLower
-                Select Case onssss
+                keyName = Mid(bandLine, 1, a - 2).ToLower
+                Select Case keyName
                     Case "fqvalue"
-                        FREQSELECT(Val(Mid(fttttt, a - 1, 1))) = Mid(fttttt, a + 1, Len(fttttt) - a)
+                        FREQSELECT(Val(Mid(bandLine, a - 1, 1))) = Mid(bandLine, a + 1, Len(bandLine) - a)
                         s = s + 1
                     Case "datamin"
-                        SetRXFQMin(Val(Mid(fttttt, a - 1, 1))) = Val(Mid(fttttt, a + 1, Len(fttttt) - a))
+                        SetRXFQMin(Val(Mid(bandLine, a - 1, 1))) = Val(Mid(bandLine, a + 1, Len(bandLine) - a))
                         s = s + 1
                     Case "datamax"
-                        SetRXFQMax(Val(Mid(fttttt, a - 1, 1))) = Val(Mid(fttttt, a + 1, Len(fttttt) - a))
+                        SetRXFQMax(Val(Mid(bandLine, a - 1, 1))) = Val(Mid(bandLine, a + 1, Len(bandLine) - a))
                         s = s + 1
                 End Select
             End If
@@ -142,7 +142,6 @@ Module Module1_Setting
         Com1Max = CInt(s / 3)
         For R = N To FileLong
             If Mid(Replace(SetLang(R), " ", ""), 1, 7).ToUpper = "CHANNEL" Then CHMAX = Val(Mid(Replace(SetLang(R), " ", ""), 9, Len(Replace(SetLang(R), " ", "")) - 8))
-            Dim bb As String = Mid(Replace(SetLang(R), " ", ""), 1, 13).ToLower
             ' "communication=" is 14 characters; up to 21 characters after it are kept.
             If Mid(Replace(SetLang(R), " ", ""), 1, 13).ToLower = "communication" Then HANDSTR = Mid(Replace(SetLang(R), " ", ""), 15, 21)
         Next
