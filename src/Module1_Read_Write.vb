@@ -26,25 +26,23 @@ Module Module1_Read_Write
     ''' gives "C8".
     ''' </summary>
     Public Function NUMtoHEX(ByVal num As Integer) As String
-        Dim ans1 As String
         If num < 16 Then
-            ans1 = Replace("0" & Hex(num), " ", "")
+            NUMtoHEX = Replace("0" & Hex(num), " ", "")
         Else
-            ans1 = Replace(Hex(num), " ", "")
+            NUMtoHEX = Replace(Hex(num), " ", "")
         End If
-        NUMtoHEX = ans1
     End Function
     ''' <summary>
     ''' Fills the channel grid from ReadData row 5 onward, one row per grid row, then the general
     ''' options from row 21.
     ''' </summary>
     Public Sub ReadToLoad()
-        Dim loadv As Integer, tv1 As String, tv2 As String, tv3 As String, tv4 As String, twobit As Byte
+        Dim loadv As Integer, rxHex As String, txHex As String, rxTone As String, txTone As String, twobit As Byte
         For loadv = 0 To Form1.DGV.Rows.Count - 1
             ' Bytes 7 down to 4 give the receive frequency, most significant first. Bytes 11 to 8
             ' give the transmit frequency.
-            tv1 = NUMtoHEX(ReadData(loadv + 5, 7)) & NUMtoHEX(ReadData(loadv + 5, 6)) & NUMtoHEX(ReadData(loadv + 5, 5)) & NUMtoHEX(ReadData(loadv + 5, 4))
-            tv2 = NUMtoHEX(ReadData(loadv + 5, 11)) & NUMtoHEX(ReadData(loadv + 5, 10)) & NUMtoHEX(ReadData(loadv + 5, 9)) & NUMtoHEX(ReadData(loadv + 5, 8))
+            rxHex = NUMtoHEX(ReadData(loadv + 5, 7)) & NUMtoHEX(ReadData(loadv + 5, 6)) & NUMtoHEX(ReadData(loadv + 5, 5)) & NUMtoHEX(ReadData(loadv + 5, 4))
+            txHex = NUMtoHEX(ReadData(loadv + 5, 11)) & NUMtoHEX(ReadData(loadv + 5, 10)) & NUMtoHEX(ReadData(loadv + 5, 9)) & NUMtoHEX(ReadData(loadv + 5, 8))
             ' Bit 1 of byte 16 decides whether tone bytes 12 to 15 are shown.
             twobit = (ReadData(loadv + 5, 16) And 2) \ 2
             ' With AgreementFlag the hex digits are read as decimal: bytes 00 50 62 40 give
@@ -52,87 +50,87 @@ Module Module1_Read_Write
             If AgreementFlag = True Then
 
                 ' Any "FF" pair marks the channel unused and skips the rest of its row.
-                If InStr(1, tv1, "FF") <> 0 Then
+                If InStr(1, rxHex, "FF") <> 0 Then
                     Form1.DGV.Item(1, loadv).Value = Nothing
                     Continue For
                 Else
-                    Dim aaa1 As Single = Val(tv1) / 100000
-                    Dim co1 As Integer
-                    ' aaa1 is not recomputed, so the exit test only changes if selecting an index
+                    Dim rxFreq As Single = Val(rxHex) / 100000
+                    Dim band As Integer
+                    ' rxFreq is not recomputed, so the exit test only changes if selecting an index
                     ' changes RXFQMin or RXFQMax. If none fits, index Com1Max - 1 stays selected.
-                    If Not (aaa1 >= RXFQMin And aaa1 <= RXFQMax) Then
-                        For co1 = 0 To Com1Max - 1
-                            Form1.CB1index = co1
-                            Form1.ComboBox1.SelectedIndex = co1
-                            If aaa1 >= RXFQMin And aaa1 <= RXFQMax Then Exit For
+                    If Not (rxFreq >= RXFQMin And rxFreq <= RXFQMax) Then
+                        For band = 0 To Com1Max - 1
+                            Form1.CB1index = band
+                            Form1.ComboBox1.SelectedIndex = band
+                            If rxFreq >= RXFQMin And rxFreq <= RXFQMax Then Exit For
                         Next
                     End If
-                    Form1.DGV.Item(1, loadv).Value = Format(Val(tv1) / 100000, "000.00000")
-                    If tv2 = "FFFFFFFF" Then
+                    Form1.DGV.Item(1, loadv).Value = Format(Val(rxHex) / 100000, "000.00000")
+                    If txHex = "FFFFFFFF" Then
                         Form1.DGV.Item(3, loadv).Value = Nothing
                     Else
-                        Form1.DGV.Item(3, loadv).Value = Format(Val(tv2) / 100000, "000.00000")
+                        Form1.DGV.Item(3, loadv).Value = Format(Val(txHex) / 100000, "000.00000")
                     End If
                 End If
             Else
                 ' All-FF bytes mean no receive frequency.
-                If tv1 = "FFFFFFFF" Then
+                If rxHex = "FFFFFFFF" Then
                     Form1.DGV.Item(1, loadv).Value = Nothing
                 Else
                     ' Binary form: "00989680" is 10000000, shown as "100.00000".
-                    Dim aaa2 As Single = CDbl("&H" & tv1) / 100000
-                    Dim co2 As Integer
-                    If Not (aaa2 >= RXFQMin And aaa2 <= RXFQMax) Then
-                        For co2 = 0 To Com1Max - 1
-                            Form1.CB1index = co2
-                            Form1.ComboBox1.SelectedIndex = co2
-                            If aaa2 >= RXFQMin And aaa2 <= RXFQMax Then Exit For
+                    Dim rxFreq As Single = CDbl("&H" & rxHex) / 100000
+                    Dim band As Integer
+                    If Not (rxFreq >= RXFQMin And rxFreq <= RXFQMax) Then
+                        For band = 0 To Com1Max - 1
+                            Form1.CB1index = band
+                            Form1.ComboBox1.SelectedIndex = band
+                            If rxFreq >= RXFQMin And rxFreq <= RXFQMax Then Exit For
                         Next
                     End If
-                    Form1.DGV.Item(1, loadv).Value = Format(CDbl("&H" & tv1) / 100000, "000.00000")
+                    Form1.DGV.Item(1, loadv).Value = Format(CDbl("&H" & rxHex) / 100000, "000.00000")
                 End If
 
-                If tv2 = "FFFFFFFF" Then
+                If txHex = "FFFFFFFF" Then
                     Form1.DGV.Item(3, loadv).Value = Nothing
                 Else
-                    Form1.DGV.Item(3, loadv).Value = Format(CDbl("&H" & tv2) / 100000, "000.00000")
+                    Form1.DGV.Item(3, loadv).Value = Format(CDbl("&H" & txHex) / 100000, "000.00000")
                 End If
             End If
             ' Only rows with a receive frequency get tones, flags and locked cells.
             If Form1.DGV.Item(1, loadv).Value <> Nothing Then
                 If twobit <> 0 Then
-                    tv3 = NUMtoHEX(ReadData(loadv + 5, 13)) & NUMtoHEX(ReadData(loadv + 5, 12))
-                    tv4 = NUMtoHEX(ReadData(loadv + 5, 15)) & NUMtoHEX(ReadData(loadv + 5, 14))
+                    rxTone = NUMtoHEX(ReadData(loadv + 5, 13)) & NUMtoHEX(ReadData(loadv + 5, 12))
+                    txTone = NUMtoHEX(ReadData(loadv + 5, 15)) & NUMtoHEX(ReadData(loadv + 5, 14))
                     ' FFFF means off. A leading 0 or other digit is a tone in tenths, so "0885"
                     ' gives "88.5". A leading 8 or C marks a code whose low three hex digits go
                     ' through TenToEight, ending in N or I.
-                    If tv3 = "FFFF" Then
+                    If rxTone = "FFFF" Then
                         Form1.DGV.Item(2, loadv).Value = "OFF"
                     Else
-                        If Left(tv3, 1) = "0" Then
-                            tv3 = Format(Val(tv3) / 10, "0.0")
-                        ElseIf Left(tv3, 1) = "8" Then
-                            tv3 = Replace("D" & TenToEight(Val("&H" & Mid(tv3, 2, 3))) & "N", " ", "")
-                        ElseIf Left(tv3, 1) = "C" Then
-                            tv3 = Replace("D" & TenToEight(Val("&H" & Mid(tv3, 2, 3))) & "I", " ", "")
+                        If Left(rxTone, 1) = "0" Then
+                            rxTone = Format(Val(rxTone) / 10, "0.0")
+                        ElseIf Left(rxTone, 1) = "8" Then
+                            rxTone = Replace("D" & TenToEight(Val("&H" & Mid(rxTone, 2, 3))) & "N", " ", "")
+                        ElseIf Left(rxTone, 1) = "C" Then
+                            rxTone = Replace("D" & TenToEight(Val("&H" & Mid(rxTone, 2, 3))) & "I", " ", "")
                         Else
-                            tv3 = Format(Val(tv3) / 10, "0.0")
+                            rxTone = Format(Val(rxTone) / 10, "0.0")
                         End If
-                        Form1.DGV.Item(2, loadv).Value = tv3
+                        Form1.DGV.Item(2, loadv).Value = rxTone
                     End If
-                    If tv4 = "FFFF" Then
+                    If txTone = "FFFF" Then
                         Form1.DGV.Item(4, loadv).Value = "OFF"
                     Else
-                        If Left(tv4, 1) = "0" Then
-                            tv4 = Format(Val(tv4) / 10, "0.0")
-                        ElseIf Left(tv4, 1) = "8" Then
-                            tv4 = Replace("D" & TenToEight(Val("&H" & Mid(tv4, 2, 3))) & "N", " ", "")
-                        ElseIf Left(tv4, 1) = "C" Then
-                            tv4 = Replace("D" & TenToEight(Val("&H" & Mid(tv4, 2, 3))) & "I", " ", "")
+                        If Left(txTone, 1) = "0" Then
+                            txTone = Format(Val(txTone) / 10, "0.0")
+                        ElseIf Left(txTone, 1) = "8" Then
+                            txTone = Replace("D" & TenToEight(Val("&H" & Mid(txTone, 2, 3))) & "N", " ", "")
+                        ElseIf Left(txTone, 1) = "C" Then
+                            txTone = Replace("D" & TenToEight(Val("&H" & Mid(txTone, 2, 3))) & "I", " ", "")
                         Else
-                            tv4 = Format(Val(tv4) / 10, "0.0")
+                            txTone = Format(Val(txTone) / 10, "0.0")
                         End If
-                        Form1.DGV.Item(4, loadv).Value = tv4
+                        Form1.DGV.Item(4, loadv).Value = txTone
                     End If
                 Else
                     ' Without bit 1, both tone cells show LangStr(1423).
