@@ -171,8 +171,8 @@ Module Module1_Setting
     Sub SelectIni()
         Dim Path As String
         Dim find, X, N As Integer
-        Dim Z As String
-        Dim ZZ As String
+        Dim Key As String
+        Dim Value As String
         Dim A(1000) As String
         Dim i As Integer = 0
         If LangFlag Then
@@ -194,11 +194,11 @@ Module Module1_Setting
             ' reads as 0, are ignored. A later line with the same number replaces an earlier one.
             find = InStr(1, A(N), "=") '改为运用InStr方法
             If find <> 0 Then
-                Z = Trim(Mid(A(N), 1, InStr(1, A(N), "=") - 1))
-                ZZ = Trim(Right(A(N), Len(A(N)) - InStr(1, A(N), "=")))
+                Key = Trim(Mid(A(N), 1, InStr(1, A(N), "=") - 1))
+                Value = Trim(Right(A(N), Len(A(N)) - InStr(1, A(N), "=")))
                 For X = 1000 To 2000
-                    If X = Val(Z) Then
-                        LangStr(X) = ZZ
+                    If X = Val(Key) Then
+                        LangStr(X) = Value
                         Exit For
                     End If
                 Next
