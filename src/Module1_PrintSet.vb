@@ -72,11 +72,11 @@ Module Module1_PrintSet
     ''' WinProc2.
     ''' </summary>
     Public Function ShowCenteredMessageBox(ByVal A As String, ByVal B As Integer) As Integer
-        Dim hwnd As Integer, ThreadId As Integer
-        hwnd = GetWindowLong(Form1.Handle, GWL_HINSTANCE)
+        Dim hInstance As Integer, ThreadId As Integer
+        hInstance = GetWindowLong(Form1.Handle, GWL_HINSTANCE)
         ThreadId = GetCurrentThreadId() '获取当前线程 ID
         '安装一个HooK
-        hHook = SetWindowsHookEx(WH_CBT, AddressOf WinProc2, hwnd, ThreadId)
+        hHook = SetWindowsHookEx(WH_CBT, AddressOf WinProc2, hInstance, ThreadId)
         ShowCenteredMessageBox = MsgBox(A, B)
     End Function
 End Module
